@@ -386,6 +386,47 @@ Namespace AddOn.Video
     End Enum
 
     ''' <summary>
+    ''' A video frame's size and pixel format, filled by BASS_Video_GetFrameInfo.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential)>
+    Public NotInheritable Class BASS_VIDEO_FRAMEINFO
+        Public width As Integer
+        Public height As Integer
+        Public format As BASSVIDEOFormat
+    End Class
+
+    ''' <summary>
+    ''' A stream's video size and media type, filled by BASS_Video_GetInfo.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential)>
+    Public NotInheritable Class BASS_VIDEO_INFO
+        Public width As Integer
+        Public height As Integer
+        Public mediaType As BASSVIDEOType
+    End Class
+
+    ''' <summary>
+    ''' The four BASSVIDEOWMSetting settings of a Windows Media (ASF) encoder, in their order.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential)>
+    Public NotInheritable Class BASS_VIDEO_ASFCONFIG
+        Public profile As BASSVIDEOWMProfile
+        Public dontCompress As Boolean
+        Public multiPass As Boolean
+        Public autoIndex As Boolean
+    End Class
+
+    ''' <summary>
+    ''' One audio format of a Windows Media codec, as BASS_Video_EncoderGetWMSetting reads it.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential)>
+    Public NotInheritable Class BASS_VIDEO_WMAUDIOFORMAT
+        Public bitrate As Integer
+        Public sampleRate As Integer
+        Public channels As Integer
+    End Class
+
+    ''' <summary>
     ''' A delegate instance passed to the native library must stay referenced from managed code
     ''' while the library may still call it. Otherwise the garbage collector can collect it and the
     ''' native call fails.

@@ -6,6 +6,11 @@
 ''' </summary>
 Public Class frmRemoteMode
 
+    ''' <summary>
+    ''' Set by OK (False) and Cancel (True), for the caller that showed the dialog.
+    ''' </summary>
+    Public Cancelled As Boolean
+
     Private Sub frmRemoteMode_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtKarmaDataPath.Text = My.Settings.RemoteKarmaDataFolderPath
         ' Checking a radio here raises its CheckedChanged handler, so the path group's visibility

@@ -1,0 +1,9 @@
+Module modEnums
+
+    Public Enum RemoteModes
+        None
+        Remote
+        Receiver
+    End Enum
+
+End Module
