@@ -208,7 +208,7 @@ Namespace AddOn.Video
         Public Shared Sub BASS_Video_CloseWindow(ByVal handle As Integer, ByVal videoNum As Integer)
         End Sub
 
-        <DllImport("BassVideo.dll", EntryPoint:="BassVideo_EnumEncoder", CharSet:=CharSet.Auto)> _
+        <DllImport("BassVideo.dll", EntryPoint:="BassVideo_ConfigEncoderFilter", CharSet:=CharSet.Auto)> _
         Public Shared Function BASS_Video_ConfigEncoderFilter(ByVal handle As Integer, ByVal encoderType As BASSVIDEOEncoderType, ByVal parentWnd As IntPtr) As Boolean
         End Function
 
@@ -791,11 +791,19 @@ Namespace AddOn.Video
         End Function
 
         Public Shared Function BASS_Video_DVD_GetAudioLanguage(ByVal handle As Integer, ByVal langIdx As Integer) As String
-            Return ""
+            Dim languagePtr As IntPtr = BASS_Video_DVD_GetAudioLanguagePtr(handle, langIdx)
+            If languagePtr = IntPtr.Zero Then
+                Return Nothing
+            End If
+            Return Marshal.PtrToStringUni(languagePtr)
         End Function
 
         Public Shared Function BASS_Video_DVD_GetSubtileName(ByVal handle As Integer, ByVal subtitleIdx As Integer) As String
-            Return ""
+            Dim namePtr As IntPtr = BASS_Video_DVD_GetSubtileNamePtr(handle, subtitleIdx)
+            If namePtr = IntPtr.Zero Then
+                Return Nothing
+            End If
+            Return Marshal.PtrToStringUni(namePtr)
         End Function
 
         ''' <summary>
