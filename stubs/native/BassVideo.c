@@ -142,11 +142,14 @@ static int read_head(const char *file, unsigned char *head)
     return n;
 }
 
-static int from_file(const char *file, VIDEOPROC proc, void *user)
+/* Reads a file's first bytes into s as parse does; FALSE when the file cannot be read. */
+static BOOL probe(const char *file, Stream *s)
 {
     unsigned char head[72];
     int n = read_head(file, head);
-    return n < 0 ? fail_with(ERROR_UNKNOWN) : handle_of(create(MEDIA, file, head, n, 0, proc, user));
+    if (n >= 0)
+        parse(s, head, n);
+    return n >= 0;
 }
 
 BOOL BassVideo_Init(void) { return 1; }
@@ -170,7 +173,12 @@ void BassVideo_Free(void)
             BassVideo_StreamFree(streams[i].handle);
 }
 
-int BassVideo_StreamCreateFile(const char *file, int flags, int bassFlags, VIDEOPROC proc, void *user) { return from_file(file, proc, user); }
+int BassVideo_StreamCreateFile(const char *file, int flags, int bassFlags, VIDEOPROC proc, void *user)
+{
+    unsigned char head[72];
+    int n = read_head(file, head);
+    return n < 0 ? fail_with(ERROR_UNKNOWN) : handle_of(create(MEDIA, file, head, n, 0, proc, user));
+}
 
 int BassVideo_StreamCreateURL(const char *url, int flags, int bassFlags, VIDEOPROC proc, void *user)
 {
@@ -205,12 +213,9 @@ int BassVideo_DVD_StreamCreate(const char *file, int flags, int bassFlags, VIDEO
 int BassVideo_AddFile(int handle, const char *file, int flags, int bassFlags, VIDEOPROC proc, void *user)
 {
     STREAM(handle, 0);
-    unsigned char head[72];
-    int n = read_head(file, head);
-    if (n < 0)
-        return fail_with(ERROR_UNKNOWN);
     Stream added = {0};
-    parse(&added, head, n);
+    if (!probe(file, &added))
+        return fail_with(ERROR_UNKNOWN);
     s->length += added.length;
     if (proc)
         proc(handle, OPEN_DONE, 0, 0, user);
@@ -394,11 +399,8 @@ BOOL BassVideo_SaveGraphFile(int handle, const char *file, int flags)
 /* Writes a blank 24-bit bitmap of the source's frame size (1 by 1 where it has none). */
 BOOL BassVideo_CaptureBitmap(const char *source, double time, const char *output, int flags)
 {
-    unsigned char head[72];
-    int n = read_head(source, head);
     Stream s = {0};
-    parse(&s, head, n);
-    FILE *f = n < 0 ? NULL : fopen(output, "wb");
+    FILE *f = probe(source, &s) ? fopen(output, "wb") : NULL;
     if (!f)
         return fail_with(ERROR_UNKNOWN);
     int32_t width = s.width ? s.width : 1, height = s.height ? s.height : 1, row = (width * 3 + 3) & ~3;
