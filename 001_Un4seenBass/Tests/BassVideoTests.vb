@@ -46,7 +46,7 @@ Public Class BassVideoTests
     ''' </summary>
     Private Shared Sub Unload()
         V.FreeMe()
-        GetType(V).GetField("_myModuleHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
+        GetType(V).GetField("_myModuleHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, IntPtr.Zero)
     End Sub
 
     Private Shared Function Named(ByVal enumerate As Func(Of FILTERENCODERPROC, Boolean)) As Dictionary(Of String, IntPtr)

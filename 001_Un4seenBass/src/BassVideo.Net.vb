@@ -9,7 +9,7 @@ Public Class UtilsAddOn
 
     ' kernel32 - general functions for dynamic loading
     <DllImport("kernel32.dll", EntryPoint:="LoadLibrary", CharSet:=CharSet.Auto)>
-    Public Shared Function LIBLoadLibrary(<[In]()> ByVal fileName As String) As Integer
+    Public Shared Function LIBLoadLibrary(<[In]()> ByVal fileName As String) As IntPtr
     End Function
 
     ''' <summary>
@@ -17,7 +17,7 @@ Public Class UtilsAddOn
     ''' value that LIBLoadLibrary returned.
     ''' </summary>
     <DllImport("kernel32.dll", EntryPoint:="FreeLibrary", CharSet:=CharSet.Auto)>
-    Public Shared Function LIBFreeLibrary(hModule As Integer) As Boolean
+    Public Shared Function LIBFreeLibrary(hModule As IntPtr) As Boolean
     End Function
 
     ''' <summary>
@@ -25,8 +25,8 @@ Public Class UtilsAddOn
     ''' ByRef handle is left unchanged. A caller that wants LoadLib to load again must set its
     ''' variable back to 0 itself, because LoadLib skips loading while the handle is nonzero.
     ''' </summary>
-    Friend Shared Function FreeLib(ByRef handle As Integer) As Boolean
-        If handle = 0 Then Return True
+    Friend Shared Function FreeLib(ByRef handle As IntPtr) As Boolean
+        If handle = IntPtr.Zero Then Return True
         Return UtilsAddOn.LIBFreeLibrary(handle)
     End Function
 
@@ -36,9 +36,9 @@ Public Class UtilsAddOn
     ''' is nonzero. A later call with that nonzero handle returns True without loading again. A
     ''' failed load leaves the handle at 0 and returns False.
     ''' </summary>
-    Friend Shared Function LoadLib(moduleName As String, ByRef handle As Integer) As Boolean
-        If handle = 0 Then handle = UtilsAddOn.LIBLoadLibrary(moduleName)
-        Return (handle <> 0)
+    Friend Shared Function LoadLib(moduleName As String, ByRef handle As IntPtr) As Boolean
+        If handle = IntPtr.Zero Then handle = UtilsAddOn.LIBLoadLibrary(moduleName)
+        Return (handle <> IntPtr.Zero)
     End Function
 
 End Class

@@ -1,7 +1,8 @@
 /* Stand-in for the two kernel32.dll functions that UtilsAddOn imports, LoadLibrary and
  * FreeLibrary, over dlopen. A Windows module name such as "BassVideo.dll" stands for the
  * stand-in's file "libBassVideo.so" in the same folder; a bare name is looked for beside this
- * file first, as Windows looks in the program's folder. Handles are small Integers. */
+ * file first, as Windows looks in the program's folder. A handle is the pointer-sized dlopen
+ * handle, as a Windows module handle is; FreeLibrary refuses one that LoadLibrary did not give. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <stdio.h>
@@ -21,7 +22,7 @@ static void *open_module(const char *folder, const char *name)
     return dlopen(path, RTLD_NOW);
 }
 
-int LoadLibrary(const char *fileName)
+void *LoadLibrary(const char *fileName)
 {
     char folder[4096] = "";
     const char *slash = strrchr(fileName, '/');
@@ -38,21 +39,21 @@ int LoadLibrary(const char *fileName)
     if (!module)
         module = open_module(folder, fileName);
     if (!module)
-        return 0;
+        return NULL;
     for (int i = 0; i < 64; i++)
-        if (!modules[i]) {
-            modules[i] = module;
-            return i + 1;
-        }
+        if (!modules[i])
+            return modules[i] = module;
     dlclose(module);
-    return 0;
+    return NULL;
 }
 
-int FreeLibrary(int hModule)
+int FreeLibrary(void *hModule)
 {
-    if (hModule < 1 || hModule > 64 || !modules[hModule - 1])
-        return 0;
-    dlclose(modules[hModule - 1]);
-    modules[hModule - 1] = NULL;
-    return 1;
+    for (int i = 0; i < 64; i++)
+        if (hModule && modules[i] == hModule) {
+            dlclose(hModule);
+            modules[i] = NULL;
+            return 1;
+        }
+    return 0;
 }

@@ -37,7 +37,7 @@ Namespace AddOn.Video
         ''' Module handle passed to UtilsAddOn by LoadMe and FreeMe. It starts at 0 and is shared by
         ''' every caller in the process.
         ''' </summary>
-        Private Shared _myModuleHandle As Integer = 0
+        Private Shared _myModuleHandle As IntPtr = IntPtr.Zero
         ''' <summary>
         ''' File name that LoadMe uses. Every DllImport below repeats the literal "BassVideo.dll",
         ''' so changing this field does not change which library the imports bind to.
