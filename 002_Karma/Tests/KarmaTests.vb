@@ -200,9 +200,10 @@ Public Class KarmaTests
         Dim path As String = Nothing
         ShowDialog(Sub(dialog)
                        path = dialog.txtKarmaDataPath.Text
-                       dialog.cmdCancel.PerformClick()
+                       dialog.cmdOK.PerformClick()
                    End Sub)
         Assert.Equal(ValidUnc & "\", path)
+        Assert.Equal(ValidUnc & "\", Settings.Default.RemoteKarmaDataFolderPath)
     End Sub
 
 End Class

@@ -58,8 +58,9 @@ Public Class frmRemoteMode
         If rbReceiver.Checked Then RemoteMode = Karma.modEnums.RemoteModes.Receiver
         If rbRemote.Checked Then
             RemoteMode = Karma.modEnums.RemoteModes.Remote
-            ' The stored path gets a trailing backslash appended.
-            My.Settings.RemoteKarmaDataFolderPath = txtKarmaDataPath.Text & "\"
+            ' The stored path ends in one backslash, also when the box already has one, as the
+            ' saved path loaded into it does.
+            My.Settings.RemoteKarmaDataFolderPath = txtKarmaDataPath.Text.TrimEnd("\"c) & "\"
         End If
         Cancelled = False
         Me.Hide()
