@@ -132,14 +132,14 @@ Public Class KarmaTests
     Public Sub K4_InvalidRemotePathsAreRefusedAndNothingIsStored()
         Dim messages As New List(Of String)
         Dim stillShown As Boolean
-        Dim dialog As frmRemoteMode = ShowDialog(Sub(shown)
-                                                     EnterRemotePath(shown, ValidFolder)
-                                                     messages.Add(OkMessage(shown))
-                                                     EnterRemotePath(shown, "\\tmp\karma-tests\missing")
-                                                     messages.Add(OkMessage(shown))
-                                                     stillShown = shown.Visible
-                                                     shown.cmdCancel.PerformClick()
-                                                 End Sub)
+        ShowDialog(Sub(dialog)
+                       EnterRemotePath(dialog, ValidFolder)
+                       messages.Add(OkMessage(dialog))
+                       EnterRemotePath(dialog, "\\tmp\karma-tests\missing")
+                       messages.Add(OkMessage(dialog))
+                       stillShown = dialog.Visible
+                       dialog.cmdCancel.PerformClick()
+                   End Sub)
         Assert.Equal({"Not a valid Network Karma Data Path", "Not a valid Network Karma Data Path"}, messages)
         Assert.True(stillShown)
         Assert.Equal(modEnums.RemoteModes.None, modMain.RemoteMode)
