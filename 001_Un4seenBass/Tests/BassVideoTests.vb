@@ -59,7 +59,7 @@ Public Class BassVideoTests
     End Function
 
     <Fact>
-    Public Sub L1_LoadMeAndFreeMe()
+    Public Sub LoadMeAndFreeMe()
         Unload()
         Assert.True(V.LoadMe())
         Assert.True(V.FreeMe())
@@ -72,7 +72,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L1_LoadMeAfterFreeMeKeepsTheFreedHandle()
+    Public Sub LoadMeAfterFreeMeKeepsTheFreedHandle()
         Unload()
         Assert.True(V.LoadMe(Folder))
         Assert.True(V.FreeMe())
@@ -82,7 +82,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L2_SetUp()
+    Public Sub InitConfigAndFree()
         Assert.True(V.BASS_Video_Init())
         Assert.Equal(&H2040105, V.BASS_Video_GetVersion())
         V.BASS_Video_SetConfig(BASSVIDEOConfig.BassVideo_Config_Renderer, BASSVIDEOOption.BassVideo_EVR)
@@ -96,7 +96,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L2_GetVersionUnpacksAndClampsTheFieldCount()
+    Public Sub GetVersionUnpacksAndClampsTheFieldCount()
         Assert.Equal(New Version(2, 0), V.BASS_Video_GetVersion(0))
         Assert.Equal(New Version(2, 4), V.BASS_Video_GetVersion(2))
         Assert.Equal(New Version(2, 4, 1), V.BASS_Video_GetVersion(3))
@@ -104,7 +104,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L3_OpenAndFreeStreams()
+    Public Sub OpenAndFreeStreams()
         Dim actions As New List(Of BASSVIDEOAction)
         Dim proc As VIDEOPROC = Sub(handle, action, param1, param2, user) actions.Add(action)
         Dim file = Open(proc)
@@ -144,7 +144,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L3_MissingSourcesAreRefusedWithAnErrorCode()
+    Public Sub MissingSourcesAreRefusedWithAnErrorCode()
         Assert.Equal(0, V.BASS_Video_StreamCreateFile(IO.Path.Combine(Temp, "missing.avi"), BASSVIDEOFlag.BASSVIDEO_DEFAULT, 0, Nothing, IntPtr.Zero))
         Assert.Equal(BASSVIDEOError.BASSVIDEO_ERROR_UNKNOW, V.BASS_Video_ErrorGetCode())
         Assert.Equal(0, V.BASS_Video_StreamCreateURL("", BASSVIDEOFlag.BASSVIDEO_DEFAULT, 0, Nothing, IntPtr.Zero))
@@ -155,7 +155,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L4_Playback()
+    Public Sub Playback()
         Dim stream = Open()
         Assert.True(V.BASS_Video_Play(stream) And V.BASS_Video_Pause(stream) And V.BASS_Video_Stop(stream))
         Assert.True(V.BASS_Video_SetPosition(stream, 9.98))
@@ -176,7 +176,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L5_VideoWindows()
+    Public Sub VideoWindows()
         Dim stream = Open()
         Dim rect As New Rectangle(0, 0, 320, 240)
         Assert.True(V.BASS_Video_AddVideo(stream, New IntPtr(11), rect, BASSVIDEOFlag.BASSVIDEO_AUTO_RESIZE))
@@ -208,7 +208,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L6_TextOverlays()
+    Public Sub TextOverlays()
         Dim stream = Open()
         Dim first = V.BASS_Video_AddText(stream, "title", 10, 10, "Arial", 16, 0, Color.Red, FontStyle.Bold Or FontStyle.Underline)
         Dim second As Integer
@@ -222,7 +222,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L7_InformationAndSnapshots()
+    Public Sub InformationAndSnapshots()
         Dim stream = Open()
         Dim info = V.BASS_Video_GetInfo(stream)
         Assert.Equal({320, 240, BASSVIDEOType.BASSVIDEO_MEDIA_AVI}, {info.width, info.height, info.mediaType})
@@ -254,7 +254,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L7_LookupsGiveNothingOnFailure()
+    Public Sub LookupsGiveNothingOnFailure()
         Assert.Null(V.BASS_Video_GetInfo(0))
         Assert.Null(V.BASS_Video_GetFrameInfo(0))
         Assert.Null(V.BASS_Video_EncoderGetWMSetting(BASSVIDEOEncoderType.EncoderType_Audio, 5))
@@ -263,7 +263,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L8_DvdNavigation()
+    Public Sub DvdNavigation()
         Dim dvd = OpenDvd()
         Assert.Equal(3, V.BASS_Video_DVD_GetTitleCount(dvd))
         Assert.Equal(2, V.BASS_Video_DVD_GetChapterCount(dvd, 2))
@@ -300,7 +300,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L9_Capture()
+    Public Sub Capture()
         Dim video = Named(Function(proc) V.BASS_Video_Capture_EnumDevice(BASSVIDEOEncoderType.Device_Video_Capture, proc, IntPtr.Zero))
         Dim audio = Named(Function(proc) V.BASS_Video_Capture_EnumDevice(BASSVIDEOEncoderType.Device_Audio_Capture, proc, IntPtr.Zero))
         Assert.Equal({"Stand-in Microphone", "Stand-in Line In"}, audio.Keys)
@@ -315,7 +315,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L10_Encoding()
+    Public Sub Encoding()
         Dim stream = Open()
         Dim guids As New List(Of Guid)
         Assert.True(V.BASS_Video_EnumEncoder(BASSVIDEOEncoderType.EncoderType_WMASF, Function(filter, name, guid, user)
@@ -346,7 +346,7 @@ Public Class BassVideoTests
     End Sub
 
     <Fact>
-    Public Sub L11_ExampleRunsOnAVideoFile()
+    Public Sub ExampleRunsOnAVideoFile()
         Dim output As New IO.StringWriter()
         Dim console = System.Console.Out
         System.Console.SetOut(output)

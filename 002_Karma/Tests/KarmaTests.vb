@@ -58,7 +58,7 @@ Public Class KarmaTests
     End Function
 
     <Fact>
-    Public Sub K1_StartShowsRemoteModeThenForm1WithMoviePlayer()
+    Public Sub StartShowsRemoteModeThenForm1WithMoviePlayer()
         Dim dialogShown, formShown As Boolean
         Dim player As Control = Nothing
         Dim playerLeft, playerTop As Double
@@ -84,7 +84,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K2_DialogOpensWithCurrentModeAndSavedPath()
+    Public Sub DialogOpensWithCurrentModeAndSavedPath()
         modMain.RemoteMode = modEnums.RemoteModes.Remote
         Dim remoteChecked, groupVisible As Boolean
         Dim path As String = Nothing
@@ -100,7 +100,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K2_PathGroupIsVisibleOnlyWhileRemoteIsChecked()
+    Public Sub PathGroupIsVisibleOnlyWhileRemoteIsChecked()
         modMain.RemoteMode = modEnums.RemoteModes.Receiver
         Dim seen As New List(Of Boolean)
         ShowDialog(Sub(dialog)
@@ -115,7 +115,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K3_BrowseFillsThePathBoxWithTheChosenFolder()
+    Public Sub BrowseFillsThePathBoxWithTheChosenFolder()
         Dim path As String = Nothing
         ShowDialog(Sub(dialog)
                        dialog.rbRemote.PerformClick()
@@ -129,7 +129,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K4_InvalidRemotePathsAreRefusedAndNothingIsStored()
+    Public Sub InvalidRemotePathsAreRefusedAndNothingIsStored()
         Dim messages As New List(Of String)
         Dim stillShown As Boolean
         ShowDialog(Sub(dialog)
@@ -147,7 +147,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K4_OkWithValidRemotePathStoresModeAndPath()
+    Public Sub OkWithValidRemotePathStoresModeAndPath()
         Dim dialog As frmRemoteMode = ShowDialog(Sub(shown)
                                                      EnterRemotePath(shown, ValidUnc)
                                                      shown.cmdOK.PerformClick()
@@ -159,7 +159,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K4_OkWithNoneOrReceiverStoresThatModeOnly()
+    Public Sub OkWithNoneOrReceiverStoresThatModeOnly()
         For Each mode In {modEnums.RemoteModes.Receiver, modEnums.RemoteModes.None}
             modMain.RemoteMode = If(mode = modEnums.RemoteModes.None, modEnums.RemoteModes.Receiver, modEnums.RemoteModes.None)
             Dim dialog As frmRemoteMode = ShowDialog(Sub(shown)
@@ -174,7 +174,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K5_CancelStoresNothing()
+    Public Sub CancelStoresNothing()
         Dim dialog As frmRemoteMode = ShowDialog(Sub(shown)
                                                      shown.rbRemote.PerformClick()
                                                      shown.txtKarmaDataPath.Text = ValidUnc
@@ -187,7 +187,7 @@ Public Class KarmaTests
     End Sub
 
     <Fact>
-    Public Sub K6_SavedPathIsInTheDialogOnTheNextStart()
+    Public Sub SavedPathIsInTheDialogOnTheNextStart()
         Later(Sub()
                   EnterRemotePath(Forms.frmRemoteMode, ValidUnc)
                   Forms.frmRemoteMode.cmdOK.PerformClick()
