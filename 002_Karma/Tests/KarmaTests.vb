@@ -120,7 +120,7 @@ Public Class KarmaTests
         ShowDialog(Sub(dialog)
                        dialog.rbRemote.PerformClick()
                        dialog.FolderBrowserDialog1.SelectedPath = ValidFolder
-                       Later(Sub() CType(Application.OpenForms.Cast(Of Form).Last().AcceptButton, Button).PerformClick())
+                       Later(Sub() Application.OpenForms.Cast(Of Form).Last().AcceptButton.PerformClick())
                        dialog.cmdBrowse.PerformClick()
                        path = dialog.txtKarmaDataPath.Text
                        dialog.cmdCancel.PerformClick()
